@@ -3,12 +3,10 @@ Module Module1
     Sub Main()
         ' Appending "" turns a Nothing result into an empty string, so the blank check below also
         ' covers no arguments.
-        Argument = Command() & ""
+        Argument = Replace(Command(), """", "") & ""
         If Argument = "" Then
             HelpMsg()
-        ElseIf Argument.EndsWith(".txt") Then
-            ' EndsWith here is case-sensitive, so a name ending in .TXT gets the error and help
-            ' instead.
+        ElseIf Argument.EndsWith(".txt", StringComparison.OrdinalIgnoreCase) Then
             FlashCardIt()
         Else
             Console.WriteLine("Error: Program can only read text files.")
